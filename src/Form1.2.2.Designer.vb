@@ -1,0 +1,4 @@
+Partial Class Form1
+    Inherits JK_Bibliotekax_4.Form_Pusta
+
+End Class

@@ -1,0 +1,57 @@
+Partial Class Form1
+    Inherits JK_Bibliotekax_4.Form_Pusta
+
+    Public WithEvents Button_Zapisz As Button
+    Friend WithEvents GroupBox_Archiwalne As GroupBox
+    Friend WithEvents DGV As DataGridView
+    Public WithEvents Button_NowyWpis As Button
+    Friend WithEvents GroupBox5 As GroupBox
+    Friend WithEvents Label15 As Label
+    Friend WithEvents Label14 As Label
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents TextBox_Zapach As TextBox
+    Friend WithEvents Label13 As Label
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Label11 As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label7 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents NumericUpDown_WagaNetto As NumericUpDown
+    Friend WithEvents NumericUpDown_Tara As NumericUpDown
+    Friend WithEvents NumericUpDown_WagaBrutto As NumericUpDown
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents Label17 As Label
+    Friend WithEvents TextBox_NrRejestracyjny As TextBox
+    Friend WithEvents TextBox_Kierowca As TextBox
+    Friend WithEvents Label16 As Label
+    Friend WithEvents TextBox_DataProdukcjiPartii As TextBox
+    Friend WithEvents TextBox_NrProtokolu As TextBox
+    Friend WithEvents TextBox_Zanieczyszczenia As TextBox
+    Friend WithEvents NumericUpDown_Bialko As NumericUpDown
+    Friend WithEvents NumericUpDown_LiczbaOpadania As NumericUpDown
+    Friend WithEvents NumericUpDown_Gestosc As NumericUpDown
+    Friend WithEvents NumericUpDown_Kielkowanie As NumericUpDown
+    Friend WithEvents NumericUpDown_Gluten As NumericUpDown
+    Friend WithEvents TextBox_Szkodniki As TextBox
+    Friend WithEvents NumericUpDown_Wilgotnosc As NumericUpDown
+    Friend WithEvents GroupBox6 As GroupBox
+    Public WithEvents Button_Drukuj_Awizo As Button
+    Public WithEvents Button_Drukuj_Protokol As Button
+    Friend WithEvents GroupBox7 As GroupBox
+    Friend WithEvents TextBox_Kontrahent As TextBox
+    Public WithEvents Button_ZapiszOPT As Button
+    Public WithEvents Button_Filtruj As Button
+    Friend WithEvents TextBox_Szukaj As TextBox
+    Public WithEvents Button_Filtruj_Kasuj As Button
+    Public WithEvents Button_Odswiez As Button
+    Friend WithEvents GroupBox8 As GroupBox
+    Friend WithEvents TextBox_Towar As TextBox
+    Friend WithEvents CheckBox_Mag1 As CheckBox
+End Class
