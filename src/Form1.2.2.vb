@@ -10,7 +10,7 @@ Partial Public Class Form1
     ''' Startup order: login first, then the warehouse settings, the grid columns and the first data
     ''' load. If login is cancelled the process ends before any of the database reads below run.
     ''' </summary>
-    Private Sub Form1_Load(sender As Object, e As EventArgs)
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
 
         SS_Dolny.Visible = True
         SS_Gorny.Visible = True

@@ -308,7 +308,7 @@ Partial Public Class Form1
                 If Rejestr_Odczytaj("Drukuj automatycznie dokument po zapisie do Optimy", False).ToString.Trim.ToUpper = "TAK" Then
                     JK_Progres.Label.Text = "Wydruk dokumentu..."
                     ' Lets the progress label repaint before printing starts.
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     Dim JK_Wydruki As New JK_Wydruki_Class(__OPT_Operator)
                     ' Same print call as the protocol button, filtered on the ID of the document
                     ' just saved; keep the two calls in step.
@@ -339,7 +339,7 @@ Partial Public Class Form1
         JK_Progres.Label.Text = "Drukowanie..."
         JK_Progres_Pokaz_Center_Form(Me, JK_Progres)
 
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
 
         ' Needs at least one selected cell; the row of the first selected cell supplies the
         ' document ID to print.

@@ -5,7 +5,7 @@ Imports JK_Bibliotekax_4.JK_Zmienne_Globalne_Module
 Imports JK_Bibliotekax_4.Module_JK_Funkcje
 Imports JK_Bibliotekax_4.Module_JK_Tabele
 
-Public Class JK_Wydruki_Class
+Partial Public Class JK_Wydruki_Class
 
     ' Akcje Eksportu plików do różnych programów
     Enum UrzadzenieWydrukuFormatEksportu As Integer
@@ -35,99 +35,6 @@ Public Class JK_Wydruki_Class
         EditableRichText = 11
     End Enum
 
-    ' Rodzaj Wydruku: Handlowy, PIT ...
-    Enum Rodzaj_Dokumentu As Integer
-        Nieokreslony = 0
-        Handlowy = 1
-        PIT = 2
-        LP = 3
-        PS = 4
-        IMIR = 5
-        EAN_Towaru = 6
-    End Enum
-
-    ' -------------------------------------
-    ' Globalne
-    Dim _Domyslny_Wydruk_Standardowy As Integer = -1 ' uninitalized jeszcze ; 0 - Tak ; 1 - Nie
-    Dim _Domyslny_ID_Wydruku As Integer = -1 ' uninitalized jeszcze
-
-    Dim _Domyslna_Sciezka_PDF As String = "" : ' uninitalized
-    Dim _Domyslna_Nazwa_Pliku As String = "" : ' uninitalized
-
-    Dim _Param_IMIR As String = ""
-    Public _Pliki_Wynikowe As New ArrayList
-    Public Sub Wyczysc_Pliki_Wynikowe()
-        ' Usuwa wszystkie ścieżki plików wynikowych obsłuzonych w ramach Instancji tej Klasy do tej pory
-        _Pliki_Wynikowe = New ArrayList ' czyście starą listę i przypisuje nową
-    End Sub
-    Sub New(ByVal _User As String)
-
-        ' -------------------------------------------------
-        Dim _sql As String = "INSERT INTO JK_CFG (CFG_Aplikacja, CFG_Stanowisko, CFG_Uzytkownik, CFG_SessionID, CFG_Profil, CFG_Uwagi, CFG_Typ, CFG_Parametr, CFG_Wartosc, CFG_ListaWartosci, CFG_GrupaPar) "
-        Dim _sql_update_set As String = ""
-        Dim _sql_update_where As String = ""
-        Dim _dt As DataTable
-        Dim _User_SQL As String = Replace(_User, "'", "''")
-        ' - Filtr aplikacji i użytkownia
-        Dim _select_filtr_CFG As String = " CFG_Aplikacja = '" & My.Application.Info.AssemblyName & "' and CFG_Uzytkownik = '" & _User_SQL & "' "
-        ' - ŚCIEŻKA PDF Default
-        _sql_update_set = "Domyślna ścieżka plików wydruków PDF"
-        _sql_update_where = System.AppDomain.CurrentDomain.BaseDirectory + "Wydruki"
-        _dt = Module_JK_Tabele.Tabela_Select("*", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
-        If _dt.Rows.Count = 0 Then
-            Module_JK_Tabele.Tabela_WykonajPolecenie(_sql & " values ('" & My.Application.Info.AssemblyName & "','','" & _User_SQL & "','','Podstawowy','','tekst','" & _sql_update_set & "','" & _sql_update_where & "','','Wydruki' ) ", False, 0)
-        End If
-        ' - NAZWA PLIKU PDF Default
-        _sql_update_set = "Domyślna nazwa pliku, dostępne macro: @@RODZAJ_WYDRUKU@@ ; @@FIRMA@@ ; @@DATA_CZAS@@ ; @@NR_PELNY@@ ; @@TRNID@@ ; @@PODID@@ ; @@PRAID@@"
-        _sql_update_where = "Wydruk_@@RODZAJ_WYDRUKU@@_@@FIRMA@@_@@DATA_CZAS@@.pdf"
-        _dt = Module_JK_Tabele.Tabela_Select("*", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
-        If _dt.Rows.Count = 0 Then
-            Module_JK_Tabele.Tabela_WykonajPolecenie(_sql & " values ('" & My.Application.Info.AssemblyName & "','','" & _User_SQL & "','','Podstawowy','','tekst','" & _sql_update_set & "','" & _sql_update_where & "','','Wydruki' ) ", False, 0)
-        End If
-        ' - Domyślny rodzaj wydruku
-        _sql_update_set = "Domyślny rodzaj wydruku"
-        _sql_update_where = "Handlowy"
-        _dt = Module_JK_Tabele.Tabela_Select("*", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
-        If _dt.Rows.Count = 0 Then
-            Module_JK_Tabele.Tabela_WykonajPolecenie(_sql & " values ('" & My.Application.Info.AssemblyName & "','','" & _User_SQL & "','','Podstawowy','','tekst','" & _sql_update_set & "','" & _sql_update_where & "','','Wydruki' ) ", False, 0)
-        End If
-        ' - CZY STANDARDOWY Tak / Nie 
-        _sql_update_set = "Domyślny wydruk: czy standardowy"
-        _sql_update_where = "Tak"
-        _dt = Module_JK_Tabele.Tabela_Select("*", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
-        If _dt.Rows.Count = 0 Then
-            Module_JK_Tabele.Tabela_WykonajPolecenie(_sql & " values ('" & My.Application.Info.AssemblyName & "','','" & _User_SQL & "','','Podstawowy','','tekst','" & _sql_update_set & "','" & _sql_update_where & "','','Wydruki' ) ", False, 0)
-        End If
-        ' - ID WYDRUKU
-        _sql_update_set = "Domyślny wydruk: ID wydrukuy"
-        _sql_update_where = "1834"
-        _dt = Module_JK_Tabele.Tabela_Select("*", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
-        If _dt.Rows.Count = 0 Then
-            Module_JK_Tabele.Tabela_WykonajPolecenie(_sql & " values ('" & My.Application.Info.AssemblyName & "','','" & _User_SQL & "','','Podstawowy','','tekst','" & _sql_update_set & "','" & _sql_update_where & "','','Wydruki' ) ", False, 0)
-        End If
-
-        ' DEFAULT IMIR
-        _sql_update_set = "IMIR - Zapytanie SQL zwracające MiesOd, RokOd, MiesDo, RokDo"
-        _sql_update_where = "Select MiesOd=1, RokOd=2020, MiesDo=12, RokDo=2020"
-        _dt = Module_JK_Tabele.Tabela_Select("*", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
-        If _dt.Rows.Count = 0 Then
-            Module_JK_Tabele.Tabela_WykonajPolecenie(_sql & " values ('" & My.Application.Info.AssemblyName & "','','" & _User_SQL & "','','Podstawowy','','tekst','" & _sql_update_set & "','" & _sql_update_where & "','','Wydruki' ) ", False, 0)
-        End If
-
-        ' -- Pomniejsze!!!
-        _sql_update_set = "_Dokumenty_Definicje_Wydrukow"
-        _sql_update_where = "1^FA^0^1834^Identyfikator~Trn_TrnID^\\localhost\Drukarka1"
-        _dt = Module_JK_Tabele.Tabela_Select("*", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
-        If _dt.Rows.Count = 0 Then
-            Module_JK_Tabele.Tabela_WykonajPolecenie(_sql & " values ('" & My.Application.Info.AssemblyName & "','','" & _User_SQL & "','','Podstawowy','','tekst','" & _sql_update_set & "','" & _sql_update_where & "','','Wydruki' ) ", False, 0)
-        End If
-        ' -------------------------------------------------
-
-        ' Zapewnienie działania Wydruków
-        Call JK_Wydruki_Inicjuj_GenRap()
-
-        Call Wyczysc_Pliki_Wynikowe()
-    End Sub
     Private Sub JK_Wydruki_Inicjuj_GenRap()
         Dim _Path_App As String = My.Application.Info.DirectoryPath
         Try

@@ -1,6 +1,6 @@
 Imports JK_Bibliotekax_4
 
-Public Class JK_Wydruki_Class
+Partial Public Class JK_Wydruki_Class
     Private _Domyslny_Wydruk_Standardowy As Integer = -1
     Private _Domyslny_ID_Wydruku As Integer = -1
 
@@ -103,18 +103,6 @@ Public Class JK_Wydruki_Class
     ''' </summary>
     Public Sub Wyczysc_Pliki_Wynikowe()
         _Pliki_Wynikowe = New ArrayList
-    End Sub
-    Private Sub JK_Wydruki_Inicjuj_GenRap()
-        Try
-            If Czy_Byl_JK_Wydruki_Inicjuj_GenRap Then Exit Sub
-            '-----------------------------------------------------
-
-            Czy_Byl_JK_Wydruki_Inicjuj_GenRap = True
-
-            'zainicjowane jest globalnie w module JK_Wydruki_Module 
-        Catch ex As Exception
-            Blad()
-        End Try
     End Sub
     ''' <summary>
     ''' Drukuj raport
@@ -648,27 +636,5 @@ Do_Wyjscia:
     End Enum
 
 
-    ''' <summary>
-    ''' Rodzaj formatu eksportu wydruku do innej aplikacji.
-    ''' </summary>
-    Public Enum UrzadzenieWydrukuFormatEksportu
-        ''' <summary>
-        ''' Values are implicit ordinals from 0. PortableDocFormat is 2 and is assigned to
-        ''' FormatPlikuDocelowego, so inserting or reordering members changes the export format
-        ''' sent.
-        ''' </summary>
-        NoFormat                                     '' Żaden format (prawdopodobnie wydruk na drukarkę)
-        TextFile                                     '' Plik tekstowy
-        PortableDocFormat                            '' PDF 
-        HTML                                         '' Dokument HTML
-        HTML40                                       '' Dokument HTML v4.0
-        XML                                          '' Dokument XML
-        Excel                                        '' Arkusz Excel
-        WordForWindows                               '' Dokument Word
-        CrystalReport                                '' Raporty Crystal
-        RichText                                     '' Dokument RTF
-        ExcelDataOnly                                '' Arkusz Excel zawierający tylko dane
-        EditableRichText                             '' Dokument RTF do edycji
-    End Enum
 
 End Class
