@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports JK_Bibliotekax_4
 
 ''' <summary>Kroki wspólne testów Optimy i wydruków: folder Optimy zastępczej, wpis w siatce, kliknięcia.</summary>
@@ -39,22 +38,20 @@ Public Module Optima_Pomoc
         End Using
     End Sub
 
-    Public Function Kontrola(Of T As Control)(f As Form, nazwa As String) As T
-        Return CType(f.Controls.Find(nazwa, True)(0), T)
-    End Function
-
     ''' <summary>Odświeża siatkę i zaznacza pierwszy wpis (wypełnia formularz).</summary>
     Public Sub Zaznacz_Pierwszy(f As Form)
-        Kontrola(Of Button)(f, "Button_Odswiez").PerformClick()
-        Dim dgv = Kontrola(Of DataGridView)(f, "DGV")
+        Pole(Of Button)(f, "Button_Odswiez").PerformClick()
+        Dim dgv = Pole(Of DataGridView)(f, "DGV")
         dgv.ClearSelection()
         dgv.CurrentCell = dgv.Rows(0).Cells(dgv.Columns.Cast(Of DataGridViewColumn).First(Function(c) c.Visible).Index)
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Uruchamia procedurę obsługi przycisku (jak kliknięcie, także gdy przycisk jest wyłączony).</summary>
-    Public Sub Kliknij(f As Form, procedura As String)
-        f.GetType().GetMethod(procedura, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(f, {Nothing, EventArgs.Empty})
+    ''' <summary>Klika włączony przycisk formularza.</summary>
+    Public Sub Kliknij(f As Form, przycisk As String)
+        Dim b = Pole(Of Button)(f, przycisk)
+        Assert.That(b.Enabled, [Is].True, przycisk & " włączony")
+        b.PerformClick()
         Application.DoEvents()
     End Sub
 
@@ -90,8 +87,8 @@ Public Class Optima_Testy
     Public Sub Zapisz_do_Optimy_tworzy_dokument_z_pozycja_atrybutami_i_laczy_wpis()
         Module_JK_Licencja._Czy_Wersja_Demo = False
         JK_Rejestry.Rejestr_Zapisz("Symbol dokumentu przyjęcia w Optimie dla magazynu 1", "PZ")
-        Kontrola(Of TextBox)(f, "TextBox_Zapach").Enabled = False
-        Kliknij(f, "Button_ZapiszOPT_Click")
+        Pole(Of TextBox)(f, "TextBox_Zapach").Enabled = False
+        Kliknij(f, "Button_ZapiszOPT")
 
         Dim rok = Date.Now.Year
         Dim nag = Module_JK_Tabele.Tabela_Select("*", "cdn.TraNag", "", "", False, 0)
@@ -119,7 +116,7 @@ Public Class Optima_Testy
         Assert.That(CInt(wpis(0)), [Is].EqualTo(1))
         Assert.That(CInt(wpis(1)), [Is].EqualTo(CInt(n("Trn_TrnID"))))
         Assert.That(Tekst_Statusu(f), Does.Contain("PZ/1/" & rok))
-        Dim dgv = Kontrola(Of DataGridView)(f, "DGV")
+        Dim dgv = Pole(Of DataGridView)(f, "DGV")
         Assert.That(dgv.Rows(0).Cells("MisaLin_NrOptima").Value, [Is].EqualTo("PZ/1/" & rok))
         Assert.That(dgv.Rows(0).Cells("w_Optimie").Value, [Is].EqualTo("Tak"))
     End Sub
@@ -127,7 +124,7 @@ Public Class Optima_Testy
     <Test>
     Public Sub Wersja_demo_nic_nie_zapisuje()
         Assert.That(Module_JK_Licencja._Czy_Wersja_Demo, [Is].True)
-        Kliknij(f, "Button_ZapiszOPT_Click")
+        Kliknij(f, "Button_ZapiszOPT")
         Assert.That(CInt(Wartosc("SELECT COUNT(*) FROM cdn.TraNag")), [Is].EqualTo(0))
         Assert.That(CInt(Wartosc("SELECT MisaLin_w_Optimie FROM dbo.MisaLin")), [Is].EqualTo(0))
     End Sub
@@ -136,7 +133,7 @@ Public Class Optima_Testy
     Public Sub Zle_haslo_operatora_nic_nie_zapisuje_i_pokazuje_blad()
         Module_JK_Licencja._Czy_Wersja_Demo = False
         Module_JK_Tabele.__OPT_Haslo = "złe"
-        Kliknij(f, "Button_ZapiszOPT_Click")
+        Kliknij(f, "Button_ZapiszOPT")
         Assert.That(CInt(Wartosc("SELECT COUNT(*) FROM cdn.TraNag")), [Is].EqualTo(0))
         Assert.That(CInt(Wartosc("SELECT MisaLin_w_Optimie FROM dbo.MisaLin")), [Is].EqualTo(0))
         Assert.That(Tekst_Statusu(f), Does.Contain("Błąd logowania do Optimy"))
@@ -144,10 +141,10 @@ Public Class Optima_Testy
 
     <Test>
     Public Sub Waga_netto_to_brutto_minus_tara_a_inaczej_zero()
-        Kontrola(Of TextBox)(f, "TextBox_NrProtokolu").Text = ""
-        Dim brutto = Kontrola(Of NumericUpDown)(f, "NumericUpDown_WagaBrutto")
-        Dim tara = Kontrola(Of NumericUpDown)(f, "NumericUpDown_Tara")
-        Dim netto = Kontrola(Of NumericUpDown)(f, "NumericUpDown_WagaNetto")
+        Pole(Of TextBox)(f, "TextBox_NrProtokolu").Text = ""
+        Dim brutto = Pole(Of NumericUpDown)(f, "NumericUpDown_WagaBrutto")
+        Dim tara = Pole(Of NumericUpDown)(f, "NumericUpDown_Tara")
+        Dim netto = Pole(Of NumericUpDown)(f, "NumericUpDown_WagaNetto")
         brutto.Value = 30000
         tara.Value = 12000
         Assert.That(netto.Value, [Is].EqualTo(18000D))

@@ -21,7 +21,7 @@ Public Class Wydruki_Testy
         Dodaj_Wpis()
         Zaznacz_Pierwszy(f)
         Module_JK_Licencja._Czy_Wersja_Demo = False
-        Kliknij(f, "Button_ZapiszOPT_Click")
+        Kliknij(f, "Button_ZapiszOPT")
         Module_JK_Licencja._Czy_Wersja_Demo = True
         Assert.That(Wartosc("SELECT Trn_NumerPelny FROM cdn.TraNag WHERE Trn_TrnID = 1"), [Is].EqualTo("PW/1/" & Date.Now.Year))
     End Sub
@@ -49,7 +49,7 @@ Public Class Wydruki_Testy
     <Test>
     Public Sub Drukuj_protokol_zapisuje_plik_dokumentu_zaznaczonego_wpisu()
         Zaznacz_Pierwszy(f)
-        Kliknij(f, "Button_Drukuj_Protokol_Click")
+        Kliknij(f, "Button_Drukuj_Protokol")
         Dim p = Plik("PROTOKOL_PW_1_" & Date.Now.Year & "_1.PDF")
         Assert.That(Czekaj_Na(p), [Is].True, p)
         Assert.That(IO.File.ReadAllText(p), Does.Contain("Dokument: PW/1/" & Date.Now.Year))
