@@ -8,7 +8,4 @@ Public Module JK_Module1
     Public Logowanie_ParamT_1 As String = ""
     Public _Bledy_Do_Logu As Boolean
 
-    Public Class MyApp_Log
-    End Class
-
 End Module
