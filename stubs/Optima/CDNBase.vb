@@ -168,11 +168,6 @@ Namespace CDNLib
                 Return pZmienne(Klucz)
             End Get
         End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return pZmienne.Count
-            End Get
-        End Property
         Public ReadOnly Property Klucze As IEnumerable(Of String)
             Get
                 Return pZmienne.Keys.ToList

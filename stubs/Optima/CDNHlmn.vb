@@ -130,23 +130,16 @@ Namespace CDNHlmn
         Public Sub Remove(a As ElementAtrybutClass)
             Lista.Remove(a)
         End Sub
-        ''' <summary>Item("TrA_DeAId = 7") or Item("TrA_Kod = 'Białko'").</summary>
+        ''' <summary>Item("TrA_DeAId = 7").</summary>
         Public Function Item(Filtr As String) As ElementAtrybutClass
             Dim f = Baza.Filtr(Filtr)
             Dim a As ElementAtrybutClass = Nothing
             If String.Equals(f.Key, "TrA_DeAId", StringComparison.OrdinalIgnoreCase) Then
                 a = Lista.FirstOrDefault(Function(x) x.DeAId.ToString = f.Value)
-            ElseIf String.Equals(f.Key, "TrA_Kod", StringComparison.OrdinalIgnoreCase) Then
-                a = Lista.FirstOrDefault(Function(x) x.Kod = f.Value)
             End If
             If a Is Nothing Then Throw New InvalidOperationException("Pozycja nie ma atrybutu: " & Filtr.Trim)
             Return a
         End Function
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Lista.Count
-            End Get
-        End Property
     End Class
 
     ''' <summary>An attribute of a position; setting Kod finds its definition in cdn.DefAtrybuty.</summary>
@@ -179,11 +172,6 @@ Namespace CDNHlmn
             Lista.Add(d)
             Return d
         End Function
-        Public ReadOnly Property Count As Integer
-            Get
-                Return Lista.Count
-            End Get
-        End Property
     End Class
 
     ''' <summary>A delivery of a position: quantity and ten features (definition id and value).</summary>

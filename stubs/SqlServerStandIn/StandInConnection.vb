@@ -8,13 +8,6 @@ Public Class StandInConnection
     Private _cs As String = ""
     Friend ReadOnly Wewnetrzne As New SqliteConnection
 
-    Public Sub New()
-    End Sub
-
-    Public Sub New(connectionString As String)
-        Me.ConnectionString = connectionString
-    End Sub
-
     ' Returned as it was set ("Initial Catalog=" stays in it).
     Public Overrides Property ConnectionString As String
         Get

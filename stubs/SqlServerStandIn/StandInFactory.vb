@@ -19,17 +19,4 @@ Public NotInheritable Class StandInFactory
         Return New SqliteParameter
     End Function
 
-    Public Overrides Function CreateDataAdapter() As DbDataAdapter
-        Return New StandInDataAdapter
-    End Function
-
-    Public Overrides Function CreateConnectionStringBuilder() As DbConnectionStringBuilder
-        Return New DbConnectionStringBuilder
-    End Function
-
-End Class
-
-' Fill works through the commands above; nothing else is needed.
-Public Class StandInDataAdapter
-    Inherits DbDataAdapter
 End Class
