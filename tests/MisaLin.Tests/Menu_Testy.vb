@@ -14,7 +14,7 @@ Public Class Menu_Testy
     <Test>
     Public Sub Konfiguracja_zapisuje_wartosci_ktore_czyta_nastepny_start()
         Dim f = Uruchom_Form1()
-        Assert.That(Pole_Magazynu(f, 2).Enabled, [Is].False, "domyślnie BRAK")
+        Assert.That(Pole(Of CheckBox)(f, "CheckBox_Mag2").Enabled, [Is].False, "domyślnie BRAK")
         Dim zakladki As String() = Nothing, lista As String() = Nothing
         Dim odp = Odpowiadaj_Oknu(Of JK_Form_Konfiguracja)(
             Sub(okno)
@@ -35,7 +35,7 @@ Public Class Menu_Testy
         f.Close()
 
         f = Uruchom_Form1()
-        Assert.That(Pole_Magazynu(f, 2).Enabled, [Is].True, "następny start czyta zapisane ID magazynu 2")
+        Assert.That(Pole(Of CheckBox)(f, "CheckBox_Mag2").Enabled, [Is].True, "następny start czyta zapisane ID magazynu 2")
         f.Close()
     End Sub
 
@@ -113,10 +113,6 @@ Public Class Menu_Testy
     ''' <summary>Pozycja górnego menu po tekście (pola TSMI_ są chronione w bibliotece).</summary>
     Private Shared Function Pozycja_Menu(f As Form, tekst As String) As ToolStripMenuItem
         Return f.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).Single(Function(i) i.Text = tekst)
-    End Function
-
-    Private Shared Function Pole_Magazynu(f As Form, nr As Integer) As CheckBox
-        Return CType(f.Controls.Find("CheckBox_Mag" & nr, True)(0), CheckBox)
     End Function
 
 End Class

@@ -20,29 +20,25 @@ Public Class Siatka_Testy
         f.Close()
     End Sub
 
-    Private Function Kontrola(Of T As Control)(nazwa As String) As T
-        Return CType(f.Controls.Find(nazwa, True)(0), T)
-    End Function
-
     Private Function Wiersze() As List(Of String)
-        Return Kontrola(Of DataGridView)("DGV").Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("MisaLin_KntNazwa").Value.ToString).ToList
+        Return Pole(Of DataGridView)(f, "DGV").Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) r.Cells("MisaLin_KntNazwa").Value.ToString).ToList
     End Function
 
     <Test>
     Public Sub Odswiez_wczytuje_wpisy_a_szukanie_je_zaweza()
         Assert.That(Wiersze(), [Is].Empty)
-        Kontrola(Of Button)("Button_Odswiez").PerformClick()
+        Pole(Of Button)(f, "Button_Odswiez").PerformClick()
         Assert.That(Wiersze(), [Is].EquivalentTo({"Kowalski", "Nowak", "Zieliński"}))
 
-        Kontrola(Of TextBox)("TextBox_Szukaj").Text = "nowa"
+        Pole(Of TextBox)(f, "TextBox_Szukaj").Text = "nowa"
         Assert.That(Wiersze(), [Is].EquivalentTo({"Nowak"}))
-        Kontrola(Of Button)("Button_Filtruj_Kasuj").PerformClick()
+        Pole(Of Button)(f, "Button_Filtruj_Kasuj").PerformClick()
         Assert.That(Wiersze(), Has.Count.EqualTo(3))
     End Sub
 
     <Test>
     Public Sub Archiwalne_pokazuje_lub_ukrywa_wpisy_zapisane_w_Optimie()
-        Dim archiwalne = Kontrola(Of CheckBox)("CheckBox_Archiwalne")
+        Dim archiwalne = Pole(Of CheckBox)(f, "CheckBox_Archiwalne")
         archiwalne.Checked = False
         Assert.That(Wiersze(), [Is].EquivalentTo({"Kowalski", "Nowak"}))
         archiwalne.Checked = True
