@@ -109,6 +109,9 @@ Partial Public Class Form1
                     Try
                         Dim el As CDNHlmn.ElementHaMag = doc.Elementy(0)
                         el.UstawDostawy()
+                        ' The deliveries the ERP allocated are dropped before the one that carries
+                        ' the features is added.
+                        el.UsunDostawy()
                         Dim d As CDNHlmn.DostawaElemClass = el.Dostawy.AddNew
                         d.Ilosc = el.IloscJM
                         Dim at As Object = el.Atrybuty
@@ -155,9 +158,6 @@ Partial Public Class Form1
                             Dim wr As CDNHlmn.ElementAtrybutClass = at.item(" TrA_DeAId  = " & d.Cecha10_DeAId)
                             d.Cecha10_Wartosc = wr.Wartosc
                         End If
-                        ' The temporary deliveries are removed again after their feature values
-                        ' are read.
-                        el.UsunDostawy()
                     Catch ex As Exception
                         Form_Status_Dodaj_Opis("#CBlad ustalania cech dostawy! => " & ex.Message, False, "", False, False)
                         TSL_Status_Ustaw_IkoneTekst(Me, My.Resources.Resources.FLAGA_CZERWONA_16x16, "Blad ustalania cech dostawy!: " & ex.Message, False, False)

@@ -239,6 +239,9 @@ Partial Public Class Form1
                     ' whose delivery features are filled.
                     Dim Element_Ha As ElementHaMag = _DokumentHa.Elementy.Item(0)
                     Element_Ha.UstawDostawy()
+                    ' The deliveries the ERP allocated are dropped before the one that carries the
+                    ' features is added.
+                    Element_Ha.UsunDostawy()
                     Dim Dostawa As DostawaElemClass = CType(Element_Ha.Dostawy.AddNew, DostawaElemClass)
                     Dostawa.Ilosc = Element_Ha.IloscJM
 
@@ -287,8 +290,6 @@ Partial Public Class Form1
                         Atrybut_Dostawy = Cechy_Dostawy.item(" TrA_DeAId  = " & Dostawa.Cecha10_DeAId)
                         Dostawa.Cecha10_Wartosc = Atrybut_Dostawy.Wartosc
                     End If
-
-                    Element_Ha.UsunDostawy()
 
 
                 Catch ex As Exception
@@ -396,9 +397,7 @@ Partial Public Class Form1
             NumericUpDown_WagaBrutto.BackColor = Color.White
         End If
         If NumericUpDown_WagaBrutto.Value <= NumericUpDown_Tara.Value Or
-        Convert.ToDouble(NumericUpDown_WagaBrutto.Value) <= 0.01 Or
-        Mag_Zaznaczony Or
-        TextBox_NrProtokolu.Text.Trim <> "" Then
+        Convert.ToDouble(NumericUpDown_WagaBrutto.Value) <= 0.01 Then
             NumericUpDown_WagaNetto.Value = 0
             NumericUpDown_WagaNetto.BackColor = Color.Red
         Else

@@ -19,11 +19,9 @@ Partial Public Class Form1
 
         '********  logika dla tara/waga netto *******************************************************
         If NumericUpDown_WagaBrutto.Value <= 0.01 Then NumericUpDown_WagaBrutto.BackColor = System.Drawing.Color.Red Else NumericUpDown_WagaBrutto.BackColor = System.Drawing.Color.White
-        ' Net weight is forced to 0 if gross is not above tare, gross is 0.01 or less, a warehouse
-        ' is already ticked, or a protocol number is filled in. Otherwise net = gross - tare, e.g.
-        ' 25000 - 12000 = 13000.
-        If NumericUpDown_WagaBrutto.Value <= NumericUpDown_Tara.Value Or NumericUpDown_WagaBrutto.Value <= 0.01 _
-            Or Mag_Zaznaczony Or TextBox_NrProtokolu.Text.Trim <> "" Then
+        ' Net weight is forced to 0 if gross is not above tare or gross is 0.01 or less. Otherwise
+        ' net = gross - tare, e.g. 25000 - 12000 = 13000.
+        If NumericUpDown_WagaBrutto.Value <= NumericUpDown_Tara.Value Or NumericUpDown_WagaBrutto.Value <= 0.01 Then
             '
             NumericUpDown_WagaNetto.Value = 0
             ' Red marks a net weight of 0.

@@ -168,9 +168,10 @@ Public Class Form2
 
             Wybrany_TwrID = CInt(DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("Twr_TwrID").Value)
             Wybrany_TwrNazwa = CStr(DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("Twr_Nazwa").Value)
-            ' CDbl parses with the current culture, so the dot is turned into a comma for a
-            ' comma-decimal culture. For example, "12.50" becomes "12,50", which reads as 12.5.
-            Wybrana_Cena = CDbl(DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("TwC_Wartosc1").Value.ToString.Replace(".", ","))
+            ' The number is taken as it comes from the database, so the culture does not matter.
+            ' A product with no price under this name (NULL) gets 0.
+            Dim Cena As Object = DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("TwC_Wartosc1").Value
+            Wybrana_Cena = If(IsDBNull(Cena), 0, CDbl(Cena))
             Wybrana_Cena_Nazwa = NazwaCeny
 
             ' OK tells the caller to read the Wybrany_ fields. If the form closes any other way,
@@ -189,9 +190,10 @@ Public Class Form2
 
             Wybrany_TwrID = CInt(DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("Twr_TwrID").Value)
             Wybrany_TwrNazwa = CStr(DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("Twr_Nazwa").Value)
-            ' Same culture handling as the first price button. This one reads the TwC_Wartosc2
+            ' Same handling as the first price button. This one reads the TwC_Wartosc2
             ' column and pairs it with NazwaCeny2.
-            Wybrana_Cena = CDbl(DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("TwC_Wartosc2").Value.ToString.Replace(".", ","))
+            Dim Cena As Object = DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("TwC_Wartosc2").Value
+            Wybrana_Cena = If(IsDBNull(Cena), 0, CDbl(Cena))
             Wybrana_Cena_Nazwa = NazwaCeny2
 
             Me.DialogResult = DialogResult.OK

@@ -64,7 +64,8 @@ Public Class Form2
                 ' enter the WHERE clause. For example, "12; 7,x" gives "in ( 12,7) ".
                 If Integer.TryParse(pGrupa.Trim, pGrupaID) Then pGrupy.Add(pGrupaID.ToString)
             Next
-            SQL_DataColumn_Where = SQL_DataColumn_Where & " and Twr_TwGGIDNumer in ( " & String.Join(",", pGrupy) & ") "
+            ' A setting with no valid group ID leaves every active product listed.
+            If pGrupy.Count > 0 Then SQL_DataColumn_Where = SQL_DataColumn_Where & " and Twr_TwGGIDNumer in ( " & String.Join(",", pGrupy) & ") "
         End If
 
         JKDGV_TWR = New JK_Bibliotekax_4.JKDGV_Class(DGV_TWR, pKolumny_TWR, , Button_Filtruj_Kasuj_TWR, Button_Filtruj_Kasuj_TWR, TextBox_Szukaj_TWR, , , True, , , , , , , , "CDN.Towary", SQL_DataColumn_Where)
@@ -136,10 +137,10 @@ Public Class Form2
             Wybrany_KntNazwa = DGV_KNT.Rows(DGV_KNT.SelectedCells(0).RowIndex).Cells("Nazwa").Value
             Wybrany_TwrID = DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("Twr_TwrID").Value
             Wybrany_TwrNazwa = DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("Twr_Nazwa").Value
-            ' The conversion from String to Double follows the current culture, so the dot is
-            ' turned into a comma first. For example, "12.50" becomes "12,50", which reads as 12.5
-            ' where the decimal separator is a comma.
-            Wybrana_Cena = DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("TwC_Wartosc1").Value.ToString.Replace(".", ",")
+            ' The number is taken as it comes from the database, so the culture does not matter. A
+            ' product with no price under this name (NULL) gets 0.
+            Dim pCena As Object = DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("TwC_Wartosc1").Value
+            Wybrana_Cena = If(IsDBNull(pCena), 0, CDbl(pCena))
             Wybrana_Cena_Nazwa = NazwaCeny
 
             ' DialogResult is set before Close, so the caller sees OK rather than Cancel.
@@ -159,7 +160,8 @@ Public Class Form2
             Wybrany_TwrNazwa = DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("Twr_Nazwa").Value
             ' Same conversion as for price 1, but it reads the TwC_Wartosc2 column. That alias
             ' must stay in step with the second price column defined in Load.
-            Wybrana_Cena = DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("TwC_Wartosc2").Value.ToString.Replace(".", ",")
+            Dim pCena As Object = DGV_TWR.Rows(DGV_TWR.SelectedCells(0).RowIndex).Cells("TwC_Wartosc2").Value
+            Wybrana_Cena = If(IsDBNull(pCena), 0, CDbl(pCena))
             Wybrana_Cena_Nazwa = NazwaCeny2
 
 

@@ -245,7 +245,7 @@ Partial Public Class JK_Wydruki_Class
                                         RokDo = _dt_execute_IMIR.Rows(0)("RokDo")
                                     End If
                                 Catch ex2 As Exception
-                                    _Retrun = ex.Message
+                                    _Retrun = ex2.Message
                                     Return _Retrun
                                 End Try
                             End Try
@@ -437,7 +437,6 @@ Partial Public Class JK_Wydruki_Class
 
                 Catch ex As Exception
                     _Retrun = "Błąd wydruku: (Ustalenie_Nazwy_Pliku) " & ex.Message
-                    _Retrun = ex.Message
                     Return _Retrun
                 End Try
                 Dim _Sciezka_plik As String = (_Sciezka & _Nazwa_Pliku).ToString.Replace("/", "_")

@@ -286,9 +286,9 @@ Partial Public Class JK_Wydruki_Class
                                 RokDo = _Tab.Rows(0).Item("RokDo")
                             End If
                         Catch ex2 As Exception
-                            ' When both queries fail, the status carries the first exception's
-                            ' message, not the fallback's.
-                            _Status = ex.Message
+                            ' When both queries fail, the status carries the fallback query's
+                            ' message.
+                            _Status = ex2.Message
                             GoTo Do_Wyjscia
                         End Try
                     End Try
@@ -494,7 +494,6 @@ Partial Public Class JK_Wydruki_Class
                     End Try
                 Catch ex As Exception
                     _Status = "Błąd wydruku: (Ustalenie_Nazwy_Pliku) " & ex.Message
-                    _Status = ex.Message
                     GoTo Do_Wyjscia
                 End Try
 
@@ -517,8 +516,8 @@ Partial Public Class JK_Wydruki_Class
 
                 WydrukDef.EMAIL_ATTACHFILEPREFIX = Plik_Wynikowy_Nazwa_Pliku
                 ' The printer pass runs first, with the requested copy count. A count of 0 or
-                ' below skips it.
-                If _ile_kopi_na_Drukarke > 0 Then
+                ' below, or the printer address -1, skips it.
+                If _ile_kopi_na_Drukarke > 0 AndAlso _Adres_Drukarki <> "-1" Then
                     WydrukDef.IloscKopii = _ile_kopi_na_Drukarke
                     WydrukDef.Urzadzenie = 2
                     'Drukarka
@@ -537,8 +536,8 @@ Partial Public Class JK_Wydruki_Class
                 ' the file name without the folder.
                 _Status = "OK - " & Plik_Wynikowy_Nazwa_Pliku.Replace("/", "_")
             Catch ex As Exception
-                Dim _MessageId = CObj(ex).MessageId
-                _Status = "Message: " & ex.Message & " InnerException: " & ex.InnerException.ToString & " MessageId: " & _MessageId
+                Dim _MessageId = ex.GetType.GetProperty("MessageId")?.GetValue(ex)
+                _Status = "Message: " & ex.Message & " InnerException: " & ex.InnerException?.ToString & " MessageId: " & _MessageId
 
             End Try
         End If

@@ -109,14 +109,14 @@ Namespace CDNHlmn
         Public ReadOnly Property Atrybuty As New ElementAtrybuty
         Public ReadOnly Property Dostawy As New DostawyElem
 
-        ''' <summary>Switches the position to deliveries set by the caller (Dostawy.AddNew).</summary>
+        ''' <summary>Allocates the position's own delivery: the whole quantity, without features.</summary>
         Public Sub UstawDostawy()
-            Dostawy.Reczne = True
+            Dostawy.Lista.Add(New DostawaElemClass With {.Ilosc = IloscJM})
         End Sub
 
-        ''' <summary>Drops the deliveries the ERP would allocate by itself; those added through Dostawy.AddNew stay.</summary>
+        ''' <summary>Drops all deliveries of the position.</summary>
         Public Sub UsunDostawy()
-            Dostawy.Lista.RemoveAll(Function(d) Not d.Reczna)
+            Dostawy.Lista.Clear()
         End Sub
     End Class
 
@@ -162,10 +162,9 @@ Namespace CDNHlmn
 
     Public Class DostawyElem
         Friend ReadOnly Lista As New List(Of DostawaElemClass)
-        Friend Reczne As Boolean
         ''' <summary>A new delivery whose feature slots 1..10 carry the definitions marked DeA_CechaLp = slot.</summary>
         Public Function AddNew() As Object
-            Dim d As New DostawaElemClass With {.Reczna = Reczne}
+            Dim d As New DostawaElemClass
             For Each r As DataRow In Baza.Zapytanie("SELECT DeA_CechaLp, DeA_DeAId FROM cdn.DefAtrybuty WHERE DeA_CechaLp BETWEEN 1 AND 10").Rows
                 d.Cecha_DeAId(CInt(r(0))) = CInt(r(1))
             Next
@@ -176,7 +175,6 @@ Namespace CDNHlmn
 
     ''' <summary>A delivery of a position: quantity and ten features (definition id and value).</summary>
     Public Class DostawaElemClass
-        Friend Reczna As Boolean
         Private ReadOnly pDeA(10) As Integer
         Private ReadOnly pWartosc(10) As String
         Public Property Ilosc As Double

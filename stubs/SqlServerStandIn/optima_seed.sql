@@ -36,8 +36,10 @@ CREATE TABLE IF NOT EXISTS cdn.DefCeny (
   DfC_DfCID int PRIMARY KEY, DfC_Lp int NOT NULL, DfC_Nazwa nvarchar(50) NOT NULL DEFAULT '');
 INSERT OR IGNORE INTO cdn.DefCeny VALUES (1, 1, 'Detaliczna'), (2, 2, 'Hurtowa 1');
 
+-- TwC_Wartosc without NOT NULL: SQLite would pass it on to a price subquery's column, which then
+-- could not hold the NULL of a goods item without that price (SQL Server does not do that).
 CREATE TABLE IF NOT EXISTS cdn.TwrCeny (
-  TwC_TwCID int PRIMARY KEY, TwC_TwrID int NOT NULL, TwC_TwCNumer int NOT NULL, TwC_Wartosc decimal(15,2) NOT NULL DEFAULT 0);
+  TwC_TwCID int PRIMARY KEY, TwC_TwrID int NOT NULL, TwC_TwCNumer int NOT NULL, TwC_Wartosc decimal(15,2) DEFAULT 0);
 INSERT OR IGNORE INTO cdn.TwrCeny VALUES
   (1, 1, 1, 0.95), (2, 1, 2, 0.90),
   (3, 2, 1, 0.70), (4, 2, 2, 0.65),

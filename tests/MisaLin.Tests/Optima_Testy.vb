@@ -141,12 +141,12 @@ Public Class Optima_Testy
 
     <Test>
     Public Sub Waga_netto_to_brutto_minus_tara_a_inaczej_zero()
-        Pole(Of TextBox)(f, "TextBox_NrProtokolu").Text = ""
+        ' Wpis ma już magazyn i numer protokołu; brutto poprawione po tarze liczy netto od nowa.
         Dim brutto = Pole(Of NumericUpDown)(f, "NumericUpDown_WagaBrutto")
         Dim tara = Pole(Of NumericUpDown)(f, "NumericUpDown_Tara")
         Dim netto = Pole(Of NumericUpDown)(f, "NumericUpDown_WagaNetto")
-        brutto.Value = 30000
         tara.Value = 12000
+        brutto.Value = 30000
         Assert.That(netto.Value, [Is].EqualTo(18000D))
         Assert.That(netto.BackColor, [Is].EqualTo(Drawing.Color.WhiteSmoke))
         tara.Value = 31000

@@ -102,6 +102,29 @@ Public Class Wpisy_Testy
         Dim towary = Nowy_Wpis("KOWALSKI", "RZEPAK", 1)
         Dim w_grupie = Module_JK_Tabele.Tabela_Select("Twr_Kod", "cdn.Towary", "Twr_TwGGIDNumer IN (12, 15) AND Twr_Nieaktywny = 0", "", False, 0).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString)
         Assert.That(towary, [Is].EquivalentTo(w_grupie))
+
+        Rejestr_Zapisz("Ogranicz towary do grupy towarowej (ID Grupy)", "x")
+        towary = Nowy_Wpis("KOWALSKI", "RZEPAK", 1)
+        Dim aktywne = Module_JK_Tabele.Tabela_Select("Twr_Kod", "cdn.Towary", "Twr_Nieaktywny = 0", "", False, 0).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString)
+        Assert.That(towary, [Is].EquivalentTo(aktywne), "bez poprawnego ID grupy wszystkie aktywne")
+    End Sub
+
+    <Test>
+    Public Sub Cena_z_okna_wyboru_nie_zalezy_od_kultury_a_brak_ceny_daje_zero()
+        f = Uruchom_Form1()
+        Dim kultura = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Nowy_Wpis("KOWALSKI", "PSZENICA", 1)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = kultura
+        End Try
+        Assert.That(Pole(Of NumericUpDown)(f, "NumericUpDown_Cena").Value, [Is].EqualTo(0.95D))
+
+        Module_JK_Tabele.Tabela_WykonajPolecenie("DELETE FROM cdn.TwrCeny WHERE TwC_TwrID = 2 AND TwC_TwCNumer = 2", False, 0)
+        Nowy_Wpis("NOWAK", "ŻYTO", 2)
+        Assert.That(Pole(Of TextBox)(f, "TextBox_Towar").Text, [Is].EqualTo("Żyto"))
+        Assert.That(Pole(Of NumericUpDown)(f, "NumericUpDown_Cena").Value, [Is].EqualTo(0D))
     End Sub
 
     <Test>

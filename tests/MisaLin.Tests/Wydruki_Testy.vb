@@ -68,6 +68,12 @@ Public Class Wydruki_Testy
     End Sub
 
     <Test>
+    Public Sub Blad_wydruku_wraca_jako_status()
+        Dim w As New MisaLin.JK_Wydruki_Class("ADMIN")
+        Assert.That(w.Wydrukuj(f, 0, True, "Trn_TrnID = 99"), Does.StartWith("Message: Nie znaleziono obiektu"))
+    End Sub
+
+    <Test>
     Public Sub Drugi_plik_tej_samej_instancji_dostaje_litere_B()
         Dim w As New MisaLin.JK_Wydruki_Class("ADMIN")
         Assert.That(w.Wydruk_do_PDF(f, "ADMIN", "Trn_TrnID = 1", ""), Does.StartWith("OK"))
