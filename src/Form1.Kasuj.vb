@@ -4,12 +4,9 @@ Partial Public Class Form1
     Inherits JK_Bibliotekax_4.Form_Pusta
 
 #Region "JK_Kontrolki"
-#Region "JK_Kontrolki"
 
 #End Region
-#End Region
 
-#Region "Form"
 #Region "Form"
 
     Private Sub NumericUpDown_Gluten_ValueChanged(sender As Object, e As EventArgs) Handles NumericUpDown_Gluten.ValueChanged
@@ -36,7 +33,6 @@ Partial Public Class Form1
         JKDGV.Odswiez_DGV(True, Nothing, False)
     End Sub
 
-#End Region
 #End Region
 
 End Class

@@ -9,8 +9,6 @@ Public Class Form2
     Public JKDGV_TWR As JK_Bibliotekax_4.JKDGV_Class
 
     Private _load As Boolean = True
-#Disable Warning BC42105 ' Function doesn't return a value on all code paths
-#Disable Warning BC42105 ' Function doesn't return a value on all code paths
     Private Sub Form2_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         SS_Dolny.Visible = False
 
@@ -73,8 +71,6 @@ Public Class Form2
         JKDGV_TWR.WierszSumowania_Ukryj()
         JKDGV_TWR.Odswiez_DGV(True)
     End Sub
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
-#Enable Warning BC42105 ' Function doesn't return a value on all code paths
     Public Sub New()
 
         ' To jest wywołanie wymagane przez projektanta.

@@ -3,7 +3,7 @@ Imports System.Reflection
 
 Public Module OptimaLoader_Module
 
-  Public pom As New MisaLin.OptimaLoader_Class
+  Public JK_OptimaLoader As New MisaLin.OptimaLoader_Class
 
 End Module
 
