@@ -43,32 +43,32 @@ Public Module JK_Asynchroniczne_Class
                     ' Print definitions are separated by "#" and the fields inside each one by
                     ' "^".
                     tablica = Dokumenty_Definicje_Wydrukow.Split("#")
-                    Dim lNr_Formularza As Integer = 0
-                    Dim lIlosc_Egzemplarzy As Integer = 0
+                    Dim lZrodloID As Integer = 0
+                    Dim lID_Wydruku As Integer = 0
                     Dim lFiltr As String = ""
                     Dim lFormularz_Istnieje As Boolean = False
                     Dim lAdres_Drukarki As String = ""
-                    For Each _Data_PRINTableAsynchronicznie As String In tablica
+                    For Each Definicja_Wydruku As String In tablica
                         Dim Tablica_Dane As String()
-                        ' Fields by position are 0 form id, 1 document type, 2 form number, 3
-                        ' copies, 4 key~value list, 5 printer address. An entry with fewer than
+                        ' Fields by position are 0 form id, 1 document type, 2 print source, 3
+                        ' print id, 4 key~value list, 5 printer address. An entry with fewer than
                         ' six fields throws and ends in the Catch.
-                        Tablica_Dane = _Data_PRINTableAsynchronicznie.Split("^")
+                        Tablica_Dane = Definicja_Wydruku.Split("^")
                         '================================================
                         '== STOSUJEMY OD 2026 WYLACZNIE WYDRUK O ID='1'
                         If Tablica_Dane(1).ToUpper = Typ_Dokumetu_Temp.ToUpper Then
                             If Tablica_Dane(0) = 1 Then
                                 lFormularz_Istnieje = True
-                                ' Any value other than exactly "1" gives form 0.
-                                lNr_Formularza = IIf(Tablica_Dane(2) = "1", 1, 0)
-                                lIlosc_Egzemplarzy = Tablica_Dane(3)
-                                Dim ttt As String() = Tablica_Dane(4).Split("~")
+                                ' Any value other than exactly "1" gives source 0.
+                                lZrodloID = IIf(Tablica_Dane(2) = "1", 1, 0)
+                                lID_Wydruku = Tablica_Dane(3)
+                                Dim Klucze_Wartosci As String() = Tablica_Dane(4).Split("~")
                                 Dim lNazwa_Pola As String = ""
                                 '=========================================================
                                 '= USTAWIANIE ZMIENNEJ  "lNazwa_Pola"
-                                For intA As Integer = 0 To ttt.Count - 1
-                                    If ttt(intA).ToUpper = "Identyfikator".ToUpper Then
-                                        lNazwa_Pola = ttt(intA + 1)
+                                For intA As Integer = 0 To Klucze_Wartosci.Count - 1
+                                    If Klucze_Wartosci(intA).ToUpper = "Identyfikator".ToUpper Then
+                                        lNazwa_Pola = Klucze_Wartosci(intA + 1)
                                         Exit For
                                     End If
                                     ' Together with the For step this moves two places per pass,
@@ -93,7 +93,7 @@ Public Module JK_Asynchroniczne_Class
                         '==================================
                         If Folder_Dokumenty_Akceptowane = True Then
                             ' Key field "X" with ID 42 gives the filter "X = 42".
-                            Drukuj_Asynchronicznie = (Drukuj_Asynchronicznie1(_Me, USER_Kod, lFiltr & " = " & ID_Temp, lAdres_Drukarki, lNr_Formularza, lIlosc_Egzemplarzy, JK_Wydruki_Class.Rodzaj_Dokumentu.Handlowy))
+                            Drukuj_Asynchronicznie = (Drukuj_Asynchronicznie1(_Me, USER_Kod, lFiltr & " = " & ID_Temp, lAdres_Drukarki, lZrodloID, lID_Wydruku, JK_Wydruki_Class.Rodzaj_Dokumentu.Handlowy))
                         Else
                         End If
                         '==================================

@@ -68,41 +68,41 @@ Partial Public Class JK_Wydruki_Class
                 Dim _Temp_PODID As Integer
                 Dim _Temp_PRAID As Integer
                 Dim _Temp_TOWID As Integer
-                Dim _sql_update_set As String = ""
+                Dim _Opis_Parametru As String = ""
                 Dim _TempDT As DataTable
                 Dim _User_SQL As String = Replace(_User, "'", "''")
                 Dim _select_filtr_CFG As String = " CFG_Aplikacja = '" & My.Application.Info.AssemblyName & "' and CFG_Uzytkownik = '" & _User_SQL & "' and CFG_GrupaPar = 'Wydruki' "
                 ' --------------------- BEGIN ------------------ Pobranie parametrów!!!
                 ' - ŚCIEŻKA PDF
                 If _Domyslna_Sciezka_PDF.Trim = "" Then
-                    _sql_update_set = "Domyślna ścieżka plików wydruków PDF"
-                    _TempDT = Module_JK_Tabele.Tabela_Select("CFG_Wartosc", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
+                    _Opis_Parametru = "Domyślna ścieżka plików wydruków PDF"
+                    _TempDT = Module_JK_Tabele.Tabela_Select("CFG_Wartosc", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _Opis_Parametru & "' ", "", False, 0)
                     If _TempDT.Rows.Count > 0 Then _Domyslna_Sciezka_PDF = _TempDT.Rows(0)("CFG_Wartosc")
                 End If
                 If Not System.IO.Directory.Exists(_Domyslna_Sciezka_PDF) Then System.IO.Directory.CreateDirectory(_Domyslna_Sciezka_PDF)
                 ' - NAZWA PLIKU PDF
                 If _Domyslna_Nazwa_Pliku.Trim = "" Then
-                    _sql_update_set = "Domyślna nazwa pliku, dostępne macro: @@RODZAJ_WYDRUKU@@ ; @@FIRMA@@ ; @@DATA_CZAS@@ ; @@NR_PELNY@@ ; @@TRNID@@ ; @@PODID@@ ; @@PRAID@@"
-                    _TempDT = Module_JK_Tabele.Tabela_Select("CFG_Wartosc", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
+                    _Opis_Parametru = "Domyślna nazwa pliku, dostępne macro: @@RODZAJ_WYDRUKU@@ ; @@FIRMA@@ ; @@DATA_CZAS@@ ; @@NR_PELNY@@ ; @@TRNID@@ ; @@PODID@@ ; @@PRAID@@"
+                    _TempDT = Module_JK_Tabele.Tabela_Select("CFG_Wartosc", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _Opis_Parametru & "' ", "", False, 0)
                     If _TempDT.Rows.Count > 0 Then _Domyslna_Nazwa_Pliku = _TempDT.Rows(0)("CFG_Wartosc")
                 End If
                 ' - Domyślny wydruk: ID wydruku i czy standardowy
                 ' -- Czy standardowy
                 If _Domyslny_Wydruk_Standardowy = -1 Then
-                    _sql_update_set = "Domyślny wydruk: czy standardowy"
-                    _TempDT = Module_JK_Tabele.Tabela_Select("CFG_Wartosc", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
+                    _Opis_Parametru = "Domyślny wydruk: czy standardowy"
+                    _TempDT = Module_JK_Tabele.Tabela_Select("CFG_Wartosc", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _Opis_Parametru & "' ", "", False, 0)
                     If _TempDT.Rows.Count > 0 Then _Domyslny_Wydruk_Standardowy = IIf(_TempDT.Rows(0)("CFG_Wartosc").ToString.Trim.ToUpper = "TAK", 0, 1)
                 End If
                 ' -- ID wydruku
                 If _Domyslny_ID_Wydruku = -1 Then
-                    _sql_update_set = "Domyślny wydruk: ID wydrukuy"
-                    _TempDT = Module_JK_Tabele.Tabela_Select("CFG_Wartosc", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
+                    _Opis_Parametru = "Domyślny wydruk: ID wydrukuy"
+                    _TempDT = Module_JK_Tabele.Tabela_Select("CFG_Wartosc", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _Opis_Parametru & "' ", "", False, 0)
                     If _TempDT.Rows.Count > 0 Then _Domyslny_ID_Wydruku = CInt(_TempDT.Rows(0)("CFG_Wartosc"))
                 End If
 
                 If _Param_IMIR.Trim = "" Then
-                    _sql_update_set = "IMIR - Zapytanie SQL zwracające MiesOd, RokOd, MiesDo, RokDo"
-                    _TempDT = Module_JK_Tabele.Tabela_Select("CFG_Wartosc", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
+                    _Opis_Parametru = "IMIR - Zapytanie SQL zwracające MiesOd, RokOd, MiesDo, RokDo"
+                    _TempDT = Module_JK_Tabele.Tabela_Select("CFG_Wartosc", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _Opis_Parametru & "' ", "", False, 0)
                     If _TempDT.Rows.Count > 0 Then _Param_IMIR = _TempDT.Rows(0)("CFG_Wartosc")
                 End If
                 ' --------------------- END ------------------ Pobranie parametrów!!!
@@ -111,8 +111,8 @@ Partial Public Class JK_Wydruki_Class
                 If IsNothing(_Rodzaj_Dokumentu) Then
                     Dim _Rodzaj As String = "Handlowy"
                     ' 1) Najpierw pobieranie JK_CFG 
-                    _sql_update_set = "Domyślny rodzaj wydruku"
-                    _TempDT = Module_JK_Tabele.Tabela_Select("CFG_Wartosc", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _sql_update_set & "' ", "", False, 0)
+                    _Opis_Parametru = "Domyślny rodzaj wydruku"
+                    _TempDT = Module_JK_Tabele.Tabela_Select("CFG_Wartosc", "dbo.JK_CFG", _select_filtr_CFG & "  and CFG_Parametr = '" & _Opis_Parametru & "' ", "", False, 0)
                     If _TempDT.Rows.Count > 0 Then _Rodzaj = _TempDT.Rows(0)("CFG_Wartosc")
                     ' Sprawdzenie
                     Select Case _Rodzaj
@@ -132,24 +132,24 @@ Partial Public Class JK_Wydruki_Class
                             _Rodzaj_Dokumentu = Rodzaj_Dokumentu.Nieokreslony
                     End Select
                 End If
-                Dim _Adres As String = ""
+                Dim Dokument_Nr_Pelny As String = ""
 
                 ' --- Tworzenie Sesji (Nowa)
                 Dim Session As Object = JK_OPT_Login.CreateSession()
                 Dim _Temp_Dictionary_Atrybuty As CDNLib.Dictionary = Session.CreateObject("CDNLib.Dictionary")
                 ' --- tworzenie agenta
                 Dim _Temp_Obj_WYDR As Object = Session.CreateObject("CDN.WydrFormat") ' - Wydruk
-                Dim AttribDefinition As Object = New Object
+                Dim OptimaObject As Object = New Object
                 Dim TempObject_CDN_ZmiennaDyn As Object = Session.CreateObject("CDN.ZmiennaDyn")
                 ' Definicja Dokumentowania zależnie od rodzaju wydruku
                 If _Rodzaj_Dokumentu <> Rodzaj_Dokumentu.Nieokreslony Then
                     Select Case _Rodzaj_Dokumentu
                         Case Rodzaj_Dokumentu.EAN_Towaru
                             oo()
-                            AttribDefinition = Session.CreateObject("CDN.Towary").Item(" " & FiltrTPS & " ")
-                            _Temp_TOWID = AttribDefinition.id
-                            _Adres = AttribDefinition.Kod.ToString.Replace("/", "_")
-                            _Temp_Obj_WYDR.OptimaObjectTypeInfo = AttribDefinition
+                            OptimaObject = Session.CreateObject("CDN.Towary").Item(" " & FiltrTPS & " ")
+                            _Temp_TOWID = OptimaObject.id
+                            Dokument_Nr_Pelny = OptimaObject.Kod.ToString.Replace("/", "_")
+                            _Temp_Obj_WYDR.OptimaObjectTypeInfo = OptimaObject
                             ' Definiuejmy Identyfikator do wydruku
                             TempObject_CDN_ZmiennaDyn.Nazwa = "IDENTYFIKATOR"
                             TempObject_CDN_ZmiennaDyn.Wartosc = FiltrTPS
@@ -185,26 +185,26 @@ Partial Public Class JK_Wydruki_Class
                             oo()
                         Case Rodzaj_Dokumentu.PS
                             ' Pobieranie Dokumentu w oparciu o zwartość FiltrTPS
-                            AttribDefinition = Session.CreateObject("CDN.DokumentyKK").Item(" " & FiltrTPS & " ")
-                            _Temp_PODID = AttribDefinition.PodmiotID
-                            _Temp_TRNID = AttribDefinition.id
-                            _Temp_Obj_WYDR.OptimaObjectTypeInfo = AttribDefinition
+                            OptimaObject = Session.CreateObject("CDN.DokumentyKK").Item(" " & FiltrTPS & " ")
+                            _Temp_PODID = OptimaObject.PodmiotID
+                            _Temp_TRNID = OptimaObject.id
+                            _Temp_Obj_WYDR.OptimaObjectTypeInfo = OptimaObject
                             _Temp_Obj_WYDR.DokumentTyp = 223
-                            _Temp_Obj_WYDR.DokumentID = AttribDefinition.ID
+                            _Temp_Obj_WYDR.DokumentID = OptimaObject.ID
 
                             ' Definiuejmy Identyfikator do wydruku
                             TempObject_CDN_ZmiennaDyn.Nazwa = "Identyfikator"
-                            TempObject_CDN_ZmiennaDyn.Wartosc = AttribDefinition.ID
+                            TempObject_CDN_ZmiennaDyn.Wartosc = OptimaObject.ID
 
                             _Temp_Dictionary_Atrybuty.Add(TempObject_CDN_ZmiennaDyn.Nazwa, TempObject_CDN_ZmiennaDyn)
 
                         Case Rodzaj_Dokumentu.Handlowy
                             ' Pobieranie Faktury w oparciu o zwartość Define Identyfikator~TRN_TrnID/DokId
-                            AttribDefinition = Session.CreateObject("CDN.DokumentyHaMag").Item(" " & FiltrTPS & " ")
-                            _Temp_PODID = AttribDefinition.PodID
-                            _Temp_TRNID = AttribDefinition.id
-                            _Adres = AttribDefinition.numerpelny.ToString.Replace("/", "_")
-                            _Temp_Obj_WYDR.OptimaObjectTypeInfo = AttribDefinition
+                            OptimaObject = Session.CreateObject("CDN.DokumentyHaMag").Item(" " & FiltrTPS & " ")
+                            _Temp_PODID = OptimaObject.PodID
+                            _Temp_TRNID = OptimaObject.id
+                            Dokument_Nr_Pelny = OptimaObject.numerpelny.ToString.Replace("/", "_")
+                            _Temp_Obj_WYDR.OptimaObjectTypeInfo = OptimaObject
 
                             ' Definiuejmy Identyfikator do wydruku
                             TempObject_CDN_ZmiennaDyn.Nazwa = "Identyfikator"
@@ -250,19 +250,19 @@ Partial Public Class JK_Wydruki_Class
                                 End Try
                             End Try
 
-                            Dim AttribDefinitionA = Session.CreateObject("CDN.Pracownicy").Item(" " & FiltrTPS & " ")
+                            Dim Pracownik = Session.CreateObject("CDN.Pracownicy").Item(" " & FiltrTPS & " ")
 
-                            _Temp_Obj_WYDR.OptimaObjectTypeInfo = AttribDefinitionA
-                            _Temp_Obj_WYDR.DokumentID = AttribDefinitionA.ID
-                            _Temp_Obj_WYDR.WatekID = AttribDefinitionA.ID
+                            _Temp_Obj_WYDR.OptimaObjectTypeInfo = Pracownik
+                            _Temp_Obj_WYDR.DokumentID = Pracownik.ID
+                            _Temp_Obj_WYDR.WatekID = Pracownik.ID
 
                             ' Wymagane pobranie ID Pracownika do cursor
-                            _Temp_Obj_WYDR.DodajZapytanieAktualizacjiDanychRecordsetu("SELECT * FROM cdn.PracEtaty WHERE year(Pre_DataDo)=2999 and Pre_Praid =" & AttribDefinitionA.ID)
+                            _Temp_Obj_WYDR.DodajZapytanieAktualizacjiDanychRecordsetu("SELECT * FROM cdn.PracEtaty WHERE year(Pre_DataDo)=2999 and Pre_Praid =" & Pracownik.ID)
 
                             TempObject_CDN_ZmiennaDyn.Nazwa = "PracownikID"
-                            TempObject_CDN_ZmiennaDyn.Wartosc = AttribDefinitionA.ID
+                            TempObject_CDN_ZmiennaDyn.Wartosc = Pracownik.ID
 
-                            _Temp_PRAID = AttribDefinitionA.ID
+                            _Temp_PRAID = Pracownik.ID
 
                             ' --------------------------------------------
 
@@ -382,9 +382,6 @@ Partial Public Class JK_Wydruki_Class
                     _Sciezka = JK_LastChar(_Domyslna_Sciezka_PDF.Trim, "\")
                 End If
 
-                ' - - Temp pobranie Bazy Optima dla Macro __OPT_BAZA
-                Dim __OPT_Baza As String = ""
-                __OPT_Baza = Module_JK_Tabele.__OPT_Baza
                 ' - - Zmiana macro dla Sciezka
                 _Sciezka = _Sciezka.ToUpper.Replace("@@FIRMA@@", __OPT_Baza)
                 ' - Jeśli ściezka nie istnieje utwórz ją
@@ -430,7 +427,7 @@ Partial Public Class JK_Wydruki_Class
                     ' Make Nazway last
                     _Nazwa_Pliku = _Nazwa_Pliku.Replace("@@RODZAJ_WYDRUKU@@", _String_Rodzaj_Wydruku).Replace("@@DATA_CZAS@@", Format(Now, "yyyyMMdd_HHmmss")).Replace("@@FIRMA@@", __OPT_Baza)
                     Try
-                        _Nazwa_Pliku = _Nazwa_Pliku.Replace("@@NR_PELNY@@", _Adres)
+                        _Nazwa_Pliku = _Nazwa_Pliku.Replace("@@NR_PELNY@@", Dokument_Nr_Pelny)
                     Catch ex As Exception
                         oo()
                     End Try
@@ -442,9 +439,9 @@ Partial Public Class JK_Wydruki_Class
                 Dim _Sciezka_plik As String = (_Sciezka & _Nazwa_Pliku).ToString.Replace("/", "_")
                 ' Rozszerzenie pliku za ostatnią kropką, przed nim litera kolejnego pliku
                 If InStrRev(_Sciezka_plik, ".") > 0 Then
-                    _Sciezka_plik = Mid(_Sciezka_plik, 1, InStrRev(_Sciezka_plik, ".") - 1) & IIf(_Pliki_Wynikowe.Count + 1 > 1, "_" & Chr(64 + _Pliki_Wynikowe.Count + 1), "") & Mid(_Sciezka_plik, InStrRev(_Sciezka_plik, "."))
+                    _Sciezka_plik = Mid(_Sciezka_plik, 1, InStrRev(_Sciezka_plik, ".") - 1) & IIf(_Pliki_Wynikowe.Count > 0, "_" & Chr(Asc("A") + _Pliki_Wynikowe.Count), "") & Mid(_Sciezka_plik, InStrRev(_Sciezka_plik, "."))
                 Else
-                    _Sciezka_plik &= IIf(_Pliki_Wynikowe.Count + 1 > 1, "_" & Chr(64 + _Pliki_Wynikowe.Count + 1), "")
+                    _Sciezka_plik &= IIf(_Pliki_Wynikowe.Count > 0, "_" & Chr(Asc("A") + _Pliki_Wynikowe.Count), "")
                 End If
                 ' --- Dodanie ARRYA
                 _Pliki_Wynikowe.Add(_Sciezka_plik.ToString.Replace("/", "_"))

@@ -156,9 +156,9 @@ Partial Public Class JK_Wydruki_Class
 
                 Dim WydrukDef As Object
                 Dim FilterDictionary As CDNLib.Dictionary
-                Dim OptimaCursor As Object
+                Dim Session As Object
                 Dim OptimaFilterVar As Object
-                Dim OptimaFilterDef As Object
+                Dim OptimaObject As Object
 
                 ' A kind that matches no branch below (Nieokreslony, or a number outside the enum)
                 ' prints with an empty filter dictionary and no OptimaObjectTypeInfo.
@@ -186,11 +186,11 @@ Partial Public Class JK_Wydruki_Class
                 Dim Dokument_Nr_Pelny As String = ""
 
                 ' The session comes from JK_OPT_Login, not from the Optima object created above.
-                OptimaCursor = JK_Bibliotekax_4.JK_OPT_Login.CreateSession
-                FilterDictionary = OptimaCursor.CreateObject("CDNLib.Dictionary")
-                WydrukDef = OptimaCursor.CreateObject("CDN.WydrFormat")
-                OptimaFilterDef = New Object
-                OptimaFilterVar = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                Session = JK_Bibliotekax_4.JK_OPT_Login.CreateSession
+                FilterDictionary = Session.CreateObject("CDNLib.Dictionary")
+                WydrukDef = Session.CreateObject("CDN.WydrFormat")
+                OptimaObject = New Object
+                OptimaFilterVar = Session.CreateObject("CDN.ZmiennaDyn")
 
                 '-------------------------
                 '-Dla elementu wskazanego po ID potrzeby filtrowania
@@ -198,61 +198,61 @@ Partial Public Class JK_Wydruki_Class
                 If _Rodzaj_Dokumentu = JK_Wydruki_Class.Rodzaj_Dokumentu.EAN_Towaru Then
                     ' FiltrTPS is the lookup key here, wrapped in single spaces; the same wrapping
                     ' is used for every kind.
-                    OptimaFilterDef = OptimaCursor.CreateObject("CDN.Towary").Item(" " & FiltrTPS & " ")
-                    Dim TwrId As Integer = OptimaFilterDef.id
+                    OptimaObject = Session.CreateObject("CDN.Towary").Item(" " & FiltrTPS & " ")
+                    Dim TwrId As Integer = OptimaObject.id
                     ' Slashes in the product code become underscores because the code ends up in
                     ' the file name through @@NR_PELNY@@.
-                    Dokument_Nr_Pelny = OptimaFilterDef.Kod.ToString.Replace("/", "_")
-                    WydrukDef.OptimaObjectTypeInfo = OptimaFilterDef
+                    Dokument_Nr_Pelny = OptimaObject.Kod.ToString.Replace("/", "_")
+                    WydrukDef.OptimaObjectTypeInfo = OptimaObject
                     OptimaFilterVar.Nazwa = "IDENTYFIKATOR"
                     OptimaFilterVar.Wartosc = FiltrTPS
                     FilterDictionary.Add(OptimaFilterVar.Nazwa, OptimaFilterVar)
                     Dim ZmiennaIdentyfikator As Object
-                    ZmiennaIdentyfikator = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                    ZmiennaIdentyfikator = Session.CreateObject("CDN.ZmiennaDyn")
                     ZmiennaIdentyfikator.Nazwa = "IDENTYFIKATOR"
                     ZmiennaIdentyfikator.Wartosc = TwrId
                     FilterDictionary.Add(ZmiennaIdentyfikator.Nazwa, ZmiennaIdentyfikator)
                     Dim ZmienniaFiltrCeny As Object
-                    ZmienniaFiltrCeny = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                    ZmienniaFiltrCeny = Session.CreateObject("CDN.ZmiennaDyn")
                     ZmienniaFiltrCeny.Nazwa = "FILTRCENY"
                     ZmienniaFiltrCeny.Wartosc = 0
                     FilterDictionary.Add(ZmienniaFiltrCeny.Nazwa, ZmienniaFiltrCeny)
                     Dim ZmienniaIleEtykiet As Object
-                    ZmienniaIleEtykiet = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                    ZmienniaIleEtykiet = Session.CreateObject("CDN.ZmiennaDyn")
                     ZmienniaIleEtykiet.Nazwa = "ILEETYKIET"
                     ZmienniaIleEtykiet.Wartosc = 6
                     FilterDictionary.Add(ZmienniaIleEtykiet.Nazwa, ZmienniaIleEtykiet)
                     Dim ZmienniaIleZnakowNazwyTowaru As Object
-                    ZmienniaIleZnakowNazwyTowaru = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                    ZmienniaIleZnakowNazwyTowaru = Session.CreateObject("CDN.ZmiennaDyn")
                     ZmienniaIleZnakowNazwyTowaru.Nazwa = "ILEZNAKOWNAZWATOWARU"
                     ZmienniaIleZnakowNazwyTowaru.Wartosc = 50
                     FilterDictionary.Add(ZmienniaIleZnakowNazwyTowaru.Nazwa, ZmienniaIleZnakowNazwyTowaru)
 
                 ElseIf _Rodzaj_Dokumentu = JK_Wydruki_Class.Rodzaj_Dokumentu.PS Then
-                    OptimaFilterDef = OptimaCursor.CreateObject("CDN.DokumentyKK").Item(" " & FiltrTPS & " ")
+                    OptimaObject = Session.CreateObject("CDN.DokumentyKK").Item(" " & FiltrTPS & " ")
                     ' PodmiotID feeds @@PODID@@ and id feeds @@TRNID@@ in the file-name template.
-                    Dokument_PodID = OptimaFilterDef.PodmiotID
-                    Dokument_ID = OptimaFilterDef.id
-                    WydrukDef.OptimaObjectTypeInfo = OptimaFilterDef
+                    Dokument_PodID = OptimaObject.PodmiotID
+                    Dokument_ID = OptimaObject.id
+                    WydrukDef.OptimaObjectTypeInfo = OptimaObject
                     WydrukDef.DokumentTyp = 223 '225 - Faktura sprzedaży 223 - Paragon fiskalny
-                    WydrukDef.DokumentID = OptimaFilterDef.ID
+                    WydrukDef.DokumentID = OptimaObject.ID
                     OptimaFilterVar.Nazwa = "Identyfikator"
-                    OptimaFilterVar.Wartosc = OptimaFilterDef.ID
+                    OptimaFilterVar.Wartosc = OptimaObject.ID
                     FilterDictionary.Add(OptimaFilterVar.Nazwa, OptimaFilterVar)
                 ElseIf _Rodzaj_Dokumentu = JK_Wydruki_Class.Rodzaj_Dokumentu.Handlowy Then
-                    OptimaFilterDef = OptimaCursor.CreateObject("CDN.DokumentyHaMag").Item(" " & FiltrTPS & " ")
-                    Dokument_PodID = OptimaFilterDef.PodID
-                    Dokument_ID = OptimaFilterDef.id
+                    OptimaObject = Session.CreateObject("CDN.DokumentyHaMag").Item(" " & FiltrTPS & " ")
+                    Dokument_PodID = OptimaObject.PodID
+                    Dokument_ID = OptimaObject.id
                     ' The full number has slashes replaced because it is inserted into the file
                     ' name through @@NR_PELNY@@.
-                    Dokument_Nr_Pelny = OptimaFilterDef.numerpelny.ToString.Replace("/", "_")
-                    WydrukDef.OptimaObjectTypeInfo = OptimaFilterDef
+                    Dokument_Nr_Pelny = OptimaObject.numerpelny.ToString.Replace("/", "_")
+                    WydrukDef.OptimaObjectTypeInfo = OptimaObject
 
                     OptimaFilterVar.Nazwa = "Identyfikator"
                     OptimaFilterVar.Wartosc = Dokument_ID
                     FilterDictionary.Add(OptimaFilterVar.Nazwa, OptimaFilterVar)
                     Dim ZmiennaIdentyfikator As Object
-                    ZmiennaIdentyfikator = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                    ZmiennaIdentyfikator = Session.CreateObject("CDN.ZmiennaDyn")
                     ZmiennaIdentyfikator.Nazwa = "Identyfikator"
                     ZmiennaIdentyfikator.Wartosc = Dokument_ID
                     FilterDictionary.Add(ZmiennaIdentyfikator.Nazwa, ZmiennaIdentyfikator)
@@ -293,16 +293,16 @@ Partial Public Class JK_Wydruki_Class
                         End Try
                     End Try
 
-                    OptimaFilterDef = OptimaCursor.CreateObject("CDN.Pracownicy").Item(" " & FiltrTPS & " ")
-                    WydrukDef.OptimaObjectTypeInfo = OptimaFilterDef
+                    OptimaObject = Session.CreateObject("CDN.Pracownicy").Item(" " & FiltrTPS & " ")
+                    WydrukDef.OptimaObjectTypeInfo = OptimaObject
 
                     'Pracownik
-                    WydrukDef.DokumentID = OptimaFilterDef.ID
-                    WydrukDef.WatekID = OptimaFilterDef.ID
-                    WydrukDef.DodajZapytanieAktualizacjiDanychRecordsetu("SELECT * FROM cdn.PracEtaty WHERE year(Pre_DataDo)=2999 and Pre_Praid =" & OptimaFilterDef.ID)
+                    WydrukDef.DokumentID = OptimaObject.ID
+                    WydrukDef.WatekID = OptimaObject.ID
+                    WydrukDef.DodajZapytanieAktualizacjiDanychRecordsetu("SELECT * FROM cdn.PracEtaty WHERE year(Pre_DataDo)=2999 and Pre_Praid =" & OptimaObject.ID)
                     OptimaFilterVar.Nazwa = "PracownikID"
-                    OptimaFilterVar.Wartosc = OptimaFilterDef.ID
-                    PracownikID = OptimaFilterDef.ID
+                    OptimaFilterVar.Wartosc = OptimaObject.ID
+                    PracownikID = OptimaObject.ID
                     FilterDictionary.Add(OptimaFilterVar.Nazwa, OptimaFilterVar)
 
                     ' The employee key is cleared here so the non-empty filter check further down
@@ -313,33 +313,33 @@ Partial Public Class JK_Wydruki_Class
                     WydrukDef.FiltrSQL = WydrukDef.FiltrTPS
 
                     Dim ZmiennaMiesOd As Object
-                    ZmiennaMiesOd = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                    ZmiennaMiesOd = Session.CreateObject("CDN.ZmiennaDyn")
                     ZmiennaMiesOd.Nazwa = "MIESOD"
                     ZmiennaMiesOd.Wartosc = MiesOd
                     FilterDictionary.Add(ZmiennaMiesOd.Nazwa, ZmiennaMiesOd)
 
                     Dim ZmiennaRokOd As Object
-                    ZmiennaRokOd = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                    ZmiennaRokOd = Session.CreateObject("CDN.ZmiennaDyn")
                     ZmiennaRokOd.Nazwa = "ROKOD"
                     ZmiennaRokOd.Wartosc = RokOd
                     FilterDictionary.Add(ZmiennaRokOd.Nazwa, ZmiennaRokOd)
 
                     Dim ZmiennaMiesDo As Object
-                    ZmiennaMiesDo = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                    ZmiennaMiesDo = Session.CreateObject("CDN.ZmiennaDyn")
                     ZmiennaMiesDo.Nazwa = "MIESDO"
                     ZmiennaMiesDo.Wartosc = MiesDo
                     FilterDictionary.Add(ZmiennaMiesDo.Nazwa, ZmiennaMiesDo)
 
                     Dim ZmiennaRokDo As Object
-                    ZmiennaRokDo = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                    ZmiennaRokDo = Session.CreateObject("CDN.ZmiennaDyn")
                     ZmiennaRokDo.Nazwa = "ROKDO"
                     ZmiennaRokDo.Wartosc = RokDo
                     FilterDictionary.Add(ZmiennaRokDo.Nazwa, ZmiennaRokDo)
                 ElseIf _Rodzaj_Dokumentu = JK_Wydruki_Class.Rodzaj_Dokumentu.PIT Then
-                    OptimaFilterDef = OptimaCursor.CreateObject("CDNDeklaracje.Deklaracje").Item(" " & FiltrTPS & " ")
+                    OptimaObject = Session.CreateObject("CDNDeklaracje.Deklaracje").Item(" " & FiltrTPS & " ")
                     ' Only the employee ID is taken for @@PRAID@@; @@PODID@@ and @@TRNID@@ stay 0
                     ' for PIT.
-                    PracownikID = OptimaFilterDef.Pracownik.ID
+                    PracownikID = OptimaObject.Pracownik.ID
 
                     OptimaFilterVar.Nazwa = "Identyfikator"
                     OptimaFilterVar.Wartosc = FiltrTPS
@@ -349,53 +349,53 @@ Partial Public Class JK_Wydruki_Class
                     Try
                         ' A failed lookup or variable setup for the payroll ends the call with
                         ' this status before anything is printed.
-                        OptimaFilterDef = OptimaCursor.CreateObject("CDNWyplaty.Wyplaty").Item(" " & FiltrTPS & " ")
-                        WydrukDef.OptimaObjectTypeInfo = OptimaFilterDef
+                        OptimaObject = Session.CreateObject("CDNWyplaty.Wyplaty").Item(" " & FiltrTPS & " ")
+                        WydrukDef.OptimaObjectTypeInfo = OptimaObject
 
                         Dim ZmiennaDyn3 As Object
-                        ZmiennaDyn3 = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                        ZmiennaDyn3 = Session.CreateObject("CDN.ZmiennaDyn")
                         ZmiennaDyn3.Nazwa = "CZASP"
                         ZmiennaDyn3.Wartosc = 0
                         FilterDictionary.Add(ZmiennaDyn3.Nazwa, ZmiennaDyn3)
 
                         Dim ZmiennaDyn4 As Object
-                        ZmiennaDyn4 = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                        ZmiennaDyn4 = Session.CreateObject("CDN.ZmiennaDyn")
                         ZmiennaDyn4.Nazwa = "ZERO"
                         ZmiennaDyn4.Wartosc = 1
                         FilterDictionary.Add(ZmiennaDyn4.Nazwa, ZmiennaDyn4)
 
                         Dim ZmiennaDyn5 As Object
-                        ZmiennaDyn5 = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                        ZmiennaDyn5 = Session.CreateObject("CDN.ZmiennaDyn")
                         ZmiennaDyn5.Nazwa = "AKORD"
                         ZmiennaDyn5.Wartosc = 0
                         FilterDictionary.Add(ZmiennaDyn5.Nazwa, ZmiennaDyn5)
 
                         Dim ZmiennaDyn6 As Object
-                        ZmiennaDyn6 = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                        ZmiennaDyn6 = Session.CreateObject("CDN.ZmiennaDyn")
                         ZmiennaDyn6.Nazwa = "STREFY1"
                         ZmiennaDyn6.Wartosc = 0
                         FilterDictionary.Add(ZmiennaDyn6.Nazwa, ZmiennaDyn6)
 
                         Dim ZmiennaDyn7 As Object
-                        ZmiennaDyn7 = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                        ZmiennaDyn7 = Session.CreateObject("CDN.ZmiennaDyn")
                         ZmiennaDyn7.Nazwa = "WSKAZNIK"
                         ZmiennaDyn7.Wartosc = 0
                         FilterDictionary.Add(ZmiennaDyn7.Nazwa, ZmiennaDyn7)
 
                         Dim ZmiennaDyn8 As Object
-                        ZmiennaDyn8 = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                        ZmiennaDyn8 = Session.CreateObject("CDN.ZmiennaDyn")
                         ZmiennaDyn8.Nazwa = "ZALICZKA"
                         ZmiennaDyn8.Wartosc = 0
                         FilterDictionary.Add(ZmiennaDyn8.Nazwa, ZmiennaDyn8)
 
                         Dim ZmiennaDyn9 As Object
-                        ZmiennaDyn9 = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                        ZmiennaDyn9 = Session.CreateObject("CDN.ZmiennaDyn")
                         ZmiennaDyn9.Nazwa = "CZYSTAWKA"
                         ZmiennaDyn9.Wartosc = 1
                         FilterDictionary.Add(ZmiennaDyn9.Nazwa, ZmiennaDyn9)
 
                         Dim ZmiennaDyn10 As Object
-                        ZmiennaDyn10 = OptimaCursor.CreateObject("CDN.ZmiennaDyn")
+                        ZmiennaDyn10 = Session.CreateObject("CDN.ZmiennaDyn")
                         ZmiennaDyn10.Nazwa = "CZYAKRONIM"
                         ZmiennaDyn10.Wartosc = 1
                         FilterDictionary.Add(ZmiennaDyn10.Nazwa, ZmiennaDyn10)
@@ -426,11 +426,9 @@ Partial Public Class JK_Wydruki_Class
                 Else
                     Plik_Wynikowy_Katalog = _Domyslna_Sciezka_PDF.Trim
                 End If
-                Dim DB_AccountingSystemLocation As String = ""
-                DB_AccountingSystemLocation = Module_JK_Tabele.__OPT_Baza
                 ' The folder is upper-cased before @@FIRMA@@ is replaced with the database name
                 ' from __OPT_Baza, so the macro matches in any letter case.
-                Plik_Wynikowy_Katalog = Plik_Wynikowy_Katalog.ToUpper().Replace("@@FIRMA@@", DB_AccountingSystemLocation)
+                Plik_Wynikowy_Katalog = Plik_Wynikowy_Katalog.ToUpper().Replace("@@FIRMA@@", Module_JK_Tabele.__OPT_Baza)
                 ' The folder is checked and created with double quotes turned into apostrophes and
                 ' slashes into underscores.
                 If Not IO.Directory.Exists(Plik_Wynikowy_Katalog.Replace("""", "'").Replace("/", "_")) Then
@@ -464,27 +462,27 @@ Partial Public Class JK_Wydruki_Class
                         End If
                     End If
 
-                    Dim _Rad_Wydruku As String = "Inny"
+                    Dim _Rodzaj_Wydruku As String = "Inny"
                     Select Case _Rodzaj_Dokumentu
                         Case JK_Wydruki_Class.Rodzaj_Dokumentu.Handlowy
-                            _Rad_Wydruku = "Handlowy"
+                            _Rodzaj_Wydruku = "Handlowy"
                         Case JK_Wydruki_Class.Rodzaj_Dokumentu.PIT
-                            _Rad_Wydruku = "PIT"
+                            _Rodzaj_Wydruku = "PIT"
                         Case JK_Wydruki_Class.Rodzaj_Dokumentu.LP
-                            _Rad_Wydruku = "Lista Płac"
+                            _Rodzaj_Wydruku = "Lista Płac"
                         Case JK_Wydruki_Class.Rodzaj_Dokumentu.PS
-                            _Rad_Wydruku = "Potwierdzenie Salda"
+                            _Rodzaj_Wydruku = "Potwierdzenie Salda"
                         Case JK_Wydruki_Class.Rodzaj_Dokumentu.IMIR
-                            _Rad_Wydruku = "IMIR"
+                            _Rodzaj_Wydruku = "IMIR"
                         Case JK_Wydruki_Class.Rodzaj_Dokumentu.EAN_Towaru
-                            _Rad_Wydruku = "EAN_Towaru"
+                            _Rodzaj_Wydruku = "EAN_Towaru"
                         Case Else
-                            _Rad_Wydruku = "Inny"
+                            _Rodzaj_Wydruku = "Inny"
                     End Select
                     ' @@DATA_CZAS@@ has one-second resolution, so two calls within the same second
                     ' can produce the same base name. Only the letter suffix then tells the files
                     ' apart.
-                    Plik_Wynikowy_Nazwa_Pliku = Plik_Wynikowy_Nazwa_Pliku.Replace("@@RODZAJ_WYDRUKU@@", _Rad_Wydruku).Replace("@@DATA_CZAS@@", Format(Now, "yyyyMMdd_HHmmss")).Replace("@@FIRMA@@", DB_AccountingSystemLocation)
+                    Plik_Wynikowy_Nazwa_Pliku = Plik_Wynikowy_Nazwa_Pliku.Replace("@@RODZAJ_WYDRUKU@@", _Rodzaj_Wydruku).Replace("@@DATA_CZAS@@", Format(Now, "yyyyMMdd_HHmmss")).Replace("@@FIRMA@@", Module_JK_Tabele.__OPT_Baza)
                     Try
                         ' Dokument_Nr_Pelny is filled only for Handlowy and EAN_Towaru; for other
                         ' kinds this macro becomes an empty string.
@@ -504,10 +502,10 @@ Partial Public Class JK_Wydruki_Class
                     ' gets no suffix, so the sequence is none, _B, _C and so on. Example: with one
                     ' file already in _Pliki_Wynikowe, "C:\WYDRUKI\X.PDF" becomes
                     ' "C:\WYDRUKI\X_B.PDF". The count only resets through Wyczysc_Pliki_Wynikowe.
-                    Plik_Wynikowy_Nazwa = Mid(Plik_Wynikowy_Nazwa, 1, InStrRev(Plik_Wynikowy_Nazwa, ".") - 1) & IIf(_Pliki_Wynikowe.Count + 1 > 1, "_" & Chr(Asc("A") + _Pliki_Wynikowe.Count() + 1 - 1), "") & Mid(Plik_Wynikowy_Nazwa, InStrRev(Plik_Wynikowy_Nazwa, "."))
+                    Plik_Wynikowy_Nazwa = Mid(Plik_Wynikowy_Nazwa, 1, InStrRev(Plik_Wynikowy_Nazwa, ".") - 1) & IIf(_Pliki_Wynikowe.Count > 0, "_" & Chr(Asc("A") + _Pliki_Wynikowe.Count), "") & Mid(Plik_Wynikowy_Nazwa, InStrRev(Plik_Wynikowy_Nazwa, "."))
                 Else
                     ' A name without a dot gets the same letter suffix appended at the end.
-                    Plik_Wynikowy_Nazwa = Plik_Wynikowy_Nazwa & IIf(_Pliki_Wynikowe.Count + 1 > 1, "_" & Chr(Asc("A") + _Pliki_Wynikowe.Count() + 1 - 1), "")
+                    Plik_Wynikowy_Nazwa = Plik_Wynikowy_Nazwa & IIf(_Pliki_Wynikowe.Count > 0, "_" & Chr(Asc("A") + _Pliki_Wynikowe.Count), "")
                 End If
                 ' The path is listed before Wykonaj runs, so it stays in the list even when only
                 ' the printer pass runs or when printing later throws.
